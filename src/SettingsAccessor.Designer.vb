@@ -1,0 +1,8 @@
+<Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
+ Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+Friend Module SettingsAccessor
+
+    Friend Function GetSettings() As My.MySettings
+        Return My.MySettings.Default
+    End Function
+End Module
