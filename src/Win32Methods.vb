@@ -29,7 +29,7 @@ Friend Module Win32Methods
    Public MainForm As PrTest.Form1
    Public TransferCount As Long = 0
    Public TextBufferOne As String = String.Empty
-   Public AppState As ApplicationState = New ApplicationState
+   Public AppState As EmptyMarker = New EmptyMarker
    Public ConnectionsEnabled As Boolean = True
    Public TextBufferTwo As String = String.Empty
    Public TextBufferThree As String = String.Empty
