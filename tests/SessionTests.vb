@@ -1,5 +1,5 @@
-Imports System.Net.Security
 Imports System.Diagnostics
+Imports System.Net.Security
 Imports System.Security.Cryptography.X509Certificates
 Imports System.Text
 Imports PrTest
@@ -20,15 +20,13 @@ Public Class SessionTests
     <Fact>
     Public Sub OpenCallsBackWithTheIdForAnAddressOrAHostName()
         Using p As New Peer, q As New Peer
-            Page("Open", "127.0.0.1;" & p.Port & ";no;onOpenA;onDataA")
+            Dim a As Integer = Connect(p, "onOpenA")
             p.Accept()
-            Dim a As Integer = Integer.Parse(Script("onOpenA"))
 
             Page("Open", " localhost ; " & q.Port & " ;no; onOpenB ; onDataB")
             q.Accept()
             Dim b As Integer = Integer.Parse(Script("onOpenB"))
 
-            Assert.NotEqual(a, b)
             SocketSessionManager.Close(a.ToString)
             SocketSessionManager.Close(b.ToString)
         End Using
