@@ -111,9 +111,10 @@ Public NotInheritable Class SocketSessionManager
       End If
 
       Try
-         s.SetClient(New TcpClient)
-         ' Continues in OnConnected with s as the async state.
-         s.GetClient.BeginConnect(s.GetHost, s.GetPort, AddressOf OnConnected, s)
+         s.SetClient(New TcpClient(ip.AddressFamily))
+         ' Connects to the address checked above, not the host name again; continues in
+         ' OnConnected with s as the async state.
+         s.GetClient.BeginConnect(ip, s.GetPort, AddressOf OnConnected, s)
       Catch vl As Exception
 
          s.Close2(True)

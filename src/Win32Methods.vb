@@ -7,8 +7,8 @@ Imports System.Text
 ''' </summary>
 Friend Module Win32Methods
 
-   Public Declare Function GetWindowTextA Lib "user32" (ByVal p0 As IntPtr, ByVal p1 As StringBuilder, ByVal p2 As Long) As Long
-   Public Declare Function PostMessageA Lib "user32" (ByVal p0 As Integer, ByVal p1 As Integer, ByVal p2 As Integer, ByRef p3 As Integer) As Integer
+   Public Declare Function GetWindowTextA Lib "user32" (ByVal p0 As IntPtr, ByVal p1 As StringBuilder, ByVal p2 As Integer) As Integer
+   Public Declare Function PostMessageA Lib "user32" (ByVal p0 As Integer, ByVal p1 As Integer, ByVal p2 As Integer, ByVal p3 As Integer) As Integer
    Public Declare Auto Function FindWindow Lib "user32.dll" (ByVal p0 As String, ByVal p1 As String) As Integer
    Public Declare Auto Function SendMessage Lib "user32" (ByVal p0 As IntPtr, ByVal p1 As UInteger, ByVal p2 As IntPtr, ByVal p3 As IntPtr) As IntPtr
    Public Declare Auto Function FindWindowEx Lib "user32.dll" (ByVal p0 As IntPtr, ByVal p1 As IntPtr, ByVal p2 As String, ByVal p3 As String) As IntPtr

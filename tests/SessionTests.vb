@@ -27,8 +27,16 @@ Public Class SessionTests
             q.Accept()
             Dim b As Integer = Integer.Parse(Script("onOpenB"))
 
+            ' An IPv6 address connects through a client of its own family
+            Dim v6 As New TcpListener(IPAddress.IPv6Loopback, 0)
+            v6.Start()
+            Page("Open", "::1;" & CType(v6.LocalEndpoint, IPEndPoint).Port & ";no;onOpenC;onDataC")
+            Dim c As Integer = Integer.Parse(Script("onOpenC"))
+            v6.Stop()
+
             SocketSessionManager.Close(a.ToString)
             SocketSessionManager.Close(b.ToString)
+            SocketSessionManager.Close(c.ToString)
         End Using
     End Sub
 
