@@ -2,8 +2,8 @@ Imports System.IO
 Imports System.Net.Sockets
 
 ''' <summary>
-''' One TCP session opened by a page script. Close2(False) is a close on request: the caller removes
-''' the id and no later callback is made. Close2(True) is a close on a failure: the session removes
+''' One TCP session opened by a page script. Close(False) is a close on request: the caller removes
+''' the id and no later callback is made. Close(True) is a close on a failure: the session removes
 ''' its own entry and stays open to callbacks, so the Notify that follows still reaches the page.
 ''' </summary>
 Public NotInheritable Class Session
@@ -14,12 +14,12 @@ Public NotInheritable Class Session
    Private Id As Integer
    Private Host As String
    Private Port As Integer
-   Private Active As Boolean
-   Private UserName As String
-   Private Token As String
+   Private Ssl As Boolean
+   Private ConnectCallback As String
+   Private DataCallback As String
    Private Client As TcpClient
    Private Stream As Stream
-   Private Counter As Integer
+   Private QueuedBytes As Integer
    Private ReadOnly Buffer(8191) As Byte
    Private Closed As Boolean
 
@@ -48,30 +48,30 @@ Public NotInheritable Class Session
    End Function
 
    ' SSL attivo
-   Public Sub SetActive(ByVal v As Boolean)
-      Active = v
+   Public Sub SetSsl(ByVal v As Boolean)
+      Ssl = v
    End Sub
 
-   Public Function IsActive() As Boolean
-      Return Active
+   Public Function IsSsl() As Boolean
+      Return Ssl
    End Function
 
    ' Nome della callback di connessione
-   Public Sub SetUserName(ByVal v As String)
-      UserName = v
+   Public Sub SetConnectCallback(ByVal v As String)
+      ConnectCallback = v
    End Sub
 
-   Public Function GetUserName() As String
-      Return UserName
+   Public Function GetConnectCallback() As String
+      Return ConnectCallback
    End Function
 
    ' Nome della callback dei dati
-   Public Sub SetToken(ByVal v As String)
-      Token = v
+   Public Sub SetDataCallback(ByVal v As String)
+      DataCallback = v
    End Sub
 
-   Public Function GetToken() As String
-      Return Token
+   Public Function GetDataCallback() As String
+      Return DataCallback
    End Function
 
    Public Sub SetClient(ByVal v As TcpClient)
@@ -91,12 +91,12 @@ Public NotInheritable Class Session
    End Function
 
    ' Byte ancora in coda
-   Public Sub SetCounter(ByVal v As Integer)
-      Counter = v
+   Public Sub SetQueuedBytes(ByVal v As Integer)
+      QueuedBytes = v
    End Sub
 
-   Public Function GetCounter() As Integer
-      Return Counter
+   Public Function GetQueuedBytes() As Integer
+      Return QueuedBytes
    End Function
 
    ' Sempre lo stesso buffer di lettura
@@ -109,7 +109,7 @@ Public NotInheritable Class Session
    End Function
 
    ' Chiude stream e client; su errore toglie la propria voce dalla tabella
-   Public Sub Close2(ByVal onError As Boolean)
+   Public Sub Close(ByVal onError As Boolean)
       If onError Then
          SyncLock SocketSessionManager.Sessions
             Dim s As Session = Nothing

@@ -29,10 +29,10 @@ Public NotInheritable Class SocketSessionManager
       Dim ad() As String
       Dim ip As IPAddress
 
-      '  ST -> [hostname / ip address] ; [porta] ; [ssl] ; [user] ; [password]
+      '  ST -> [hostname / ip address] ; [porta] ; [ssl] ; [callback connessione] ; [callback dati]
       ad = st.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
 
-      ' RemoveEmptyEntries drops empty fields, so an empty user or token fails here as a wrong
+      ' RemoveEmptyEntries drops empty fields, so an empty callback name fails here as a wrong
       ' field count.
       If ad.Length <> 5 Then Throw New ArgumentException(StringDecoder.ie(1997117426))
 
@@ -44,17 +44,17 @@ Public NotInheritable Class SocketSessionManager
          .SetPort(Integer.Parse(ad(1).Trim))
          ' SSL is on only when the trimmed third field equals this exact string; any other value
          ' means plain TCP.
-         .SetActive(ad(2).Trim = StringDecoder.ie(1997138014))
+         .SetSsl(ad(2).Trim = StringDecoder.ie(1997138014))
 
-         .SetUserName(ad(3).Trim)
-         .SetToken(ad(4).Trim)
+         .SetConnectCallback(ad(3).Trim)
+         .SetDataCallback(ad(4).Trim)
 
       End With
 
       If String.IsNullOrEmpty(s.GetHost) Then Throw New ArgumentException(StringDecoder.ie(1997117214))
       If s.GetPort < 1 OrElse s.GetPort > 65535 Then Throw New ArgumentException(StringDecoder.ie(1997117217))
-      If String.IsNullOrEmpty(s.GetUserName) Then Throw New ArgumentException(StringDecoder.ie(1997117236))
-      If String.IsNullOrEmpty(s.GetToken) Then Throw New ArgumentException(StringDecoder.ie(1997117282))
+      If String.IsNullOrEmpty(s.GetConnectCallback) Then Throw New ArgumentException(StringDecoder.ie(1997117236))
+      If String.IsNullOrEmpty(s.GetDataCallback) Then Throw New ArgumentException(StringDecoder.ie(1997117282))
 
       ' At most 20 sessions; the limit is checked before an id is reserved.
       If Sessions.Count >= 20 Then Throw New Exception(StringDecoder.ie(1997117085) & 20 & StringDecoder.ie(1997117107))
@@ -79,7 +79,7 @@ Public NotInheritable Class SocketSessionManager
             Dns.BeginGetHostAddresses(s.GetHost, AddressOf OnHostResolved, s)
          End If
       Catch
-         s.Close2(True)
+         s.Close(True)
          Throw
       End Try
 
@@ -95,8 +95,8 @@ Public NotInheritable Class SocketSessionManager
 
       If ip.AddressFamily <> AddressFamily.InterNetwork AndAlso ip.AddressFamily <> AddressFamily.InterNetworkV6 Then
 
-         s.Close2(True)
-         Notify(s, s.GetUserName, s.GetId, StringDecoder.ie(1997117126))
+         s.Close(True)
+         Notify(s, s.GetConnectCallback, s.GetId, StringDecoder.ie(1997117126))
          Return
 
       ElseIf AreConnectionsEnabled() = False Then
@@ -104,8 +104,8 @@ Public NotInheritable Class SocketSessionManager
          ' refused with that text.
          If IsLocalTarget(ip, por) OrElse por IsNot Nothing Then
 
-            s.Close2(True)
-            Notify(s, s.GetUserName, s.GetId, If(por Is Nothing, StringDecoder.ie(1997117161), por))
+            s.Close(True)
+            Notify(s, s.GetConnectCallback, s.GetId, If(por Is Nothing, StringDecoder.ie(1997117161), por))
             Return
          End If
       End If
@@ -117,8 +117,8 @@ Public NotInheritable Class SocketSessionManager
          s.GetClient.BeginConnect(ip, s.GetPort, AddressOf OnConnected, s)
       Catch vl As Exception
 
-         s.Close2(True)
-         Notify(s, s.GetUserName, s.GetId, vl.Message)
+         s.Close(True)
+         Notify(s, s.GetConnectCallback, s.GetId, vl.Message)
       End Try
 
    End Sub
@@ -155,12 +155,12 @@ Public NotInheritable Class SocketSessionManager
       ' Aggiunge il blocco alla coda in ordine FIFO (FirstInFirstOut)
       SyncLock s.Outgoing
          ' Verifica che gli elementi non superino i 5 MB di memoria allocata
-         If s.GetCounter + dat.Length > 5242880 Then Throw New Exception(StringDecoder.ie(1997117052) & 5242880 & StringDecoder.ie(1997105580))
+         If s.GetQueuedBytes + dat.Length > 5242880 Then Throw New Exception(StringDecoder.ie(1997117052) & 5242880 & StringDecoder.ie(1997105580))
 
          ' The counter must rise with each queued block and fall in OnDataWritten, so it always
          ' equals the bytes still queued, capped at 5242880 per session.
          s.Outgoing.Add(dat)
-         s.SetCounter(s.GetCounter + dat.Length)
+         s.SetQueuedBytes(s.GetQueuedBytes + dat.Length)
          ' Only the first queued block starts a write; the rest are sent one at a time from
          ' OnDataWritten, so writes never overlap on the stream.
          If s.Outgoing.Count = 1 Then SendNext(s)
@@ -187,8 +187,8 @@ Public NotInheritable Class SocketSessionManager
          s.GetStream.BeginWrite(dat, 0, dat.Length, AddressOf OnDataWritten, s)
       Catch eq As Exception
 
-         s.Close2(True)
-         Notify(s, s.GetToken, s.GetId, Nothing, eq.Message)
+         s.Close(True)
+         Notify(s, s.GetDataCallback, s.GetId, Nothing, eq.Message)
       End Try
 
    End Sub
@@ -205,7 +205,7 @@ Public NotInheritable Class SocketSessionManager
 
             ' Removing under the lock makes a later SendData for this id fail its lookup.
             Sessions.Remove(d)
-            s.Close2(False)
+            s.Close(False)
          End If
       End SyncLock
 
@@ -223,14 +223,14 @@ Public NotInheritable Class SocketSessionManager
       SyncLock Sessions
          Dim p As KeyValuePair(Of Integer, Session)
 
-         ' With qm True each session's token callback gets its id and a null value. The table is
+         ' With qm True each session's data callback gets its id and a null value. The table is
          ' cleared only after the loop because For Each must not modify the dictionary.
          For Each p In Sessions
 
-            p.Value.Close2(False)
+            p.Value.Close(False)
 
             If qm Then
-               CallScript(p.Value.GetToken, p.Key, Nothing)
+               CallScript(p.Value.GetDataCallback, p.Key, Nothing)
             End If
          Next
 
@@ -254,15 +254,15 @@ Public NotInheritable Class SocketSessionManager
          If s.IsClosed Then Exit Sub
       Catch
 
-         s.Close2(True)
-         Notify(s, s.GetUserName, s.GetId, StringDecoder.ie(1997105593))
+         s.Close(True)
+         Notify(s, s.GetConnectCallback, s.GetId, StringDecoder.ie(1997105593))
          Exit Sub
       End Try
 
       If ilp.Length < 1 Then
 
-         s.Close2(True)
-         Notify(s, s.GetUserName, s.GetId, StringDecoder.ie(1997105593))
+         s.Close(True)
+         Notify(s, s.GetConnectCallback, s.GetId, StringDecoder.ie(1997105593))
       Else
 
          ' Only the first resolved address is tried.
@@ -277,13 +277,12 @@ Public NotInheritable Class SocketSessionManager
       Dim da As SslStream
       Try
 
-         ' EndConnect throws on a failed connect, which is reported through the user-name
-         ' callback.
+         ' EndConnect throws on a failed connect, which is reported through the connect callback.
          s.GetClient.EndConnect(ir)
          ' La connessione è stata interrotta...
          If s.IsClosed Then Exit Sub
 
-         If s.IsActive Then
+         If s.IsSsl Then
 
             ' The certificate is accepted only with no policy errors; Assign also stores the
             ' SslStream in da for the handshake call.
@@ -296,13 +295,13 @@ Public NotInheritable Class SocketSessionManager
 
             s.SetStream(s.GetClient.GetStream)
             ' A questo punto verrà mostrata la libreria come pronta ...
-            Notify(s, s.GetUserName, s.GetId)
+            Notify(s, s.GetConnectCallback, s.GetId)
          End If
 
       Catch vl As Exception
 
-         s.Close2(True)
-         Notify(s, s.GetUserName, s.GetId, vl.Message)
+         s.Close(True)
+         Notify(s, s.GetConnectCallback, s.GetId, vl.Message)
          Exit Sub
       End Try
 
@@ -324,13 +323,13 @@ Public NotInheritable Class SocketSessionManager
          If s.IsClosed Then Exit Sub
 
          ' Comunichiamo al Browser che la connessione è pronta....
-         Notify(s, s.GetUserName, s.GetId)
+         Notify(s, s.GetConnectCallback, s.GetId)
          StartRead(s)
 
       Catch vl As Exception
 
-         s.Close2(True)
-         Notify(s, s.GetUserName, s.GetId, vl.Message)
+         s.Close(True)
+         Notify(s, s.GetConnectCallback, s.GetId, vl.Message)
       End Try
    End Sub
 
@@ -349,22 +348,22 @@ Public NotInheritable Class SocketSessionManager
          ' value.
          If nr < 1 Then
 
-            s.Close2(True)
-            Notify(s, s.GetToken, s.GetId, Nothing)
+            s.Close(True)
+            Notify(s, s.GetDataCallback, s.GetId, Nothing)
             Exit Sub
          End If
 
          ' Only the first nr bytes are encoded, and before the next BeginRead reuses the shared
          ' buffer.
-         Notify(s, s.GetToken, s.GetId, Convert.ToBase64String(s.GetBuffer, 0, nr))
+         Notify(s, s.GetDataCallback, s.GetId, Convert.ToBase64String(s.GetBuffer, 0, nr))
 
          ' Continua a leggere in modo asincrono...
          s.GetStream.BeginRead(s.GetBuffer, 0, s.GetBuffer.Length, AddressOf OnDataRead, s)
 
       Catch vl As Exception
 
-         s.Close2(True)
-         Notify(s, s.GetToken, s.GetId, Nothing, vl.Message)
+         s.Close(True)
+         Notify(s, s.GetDataCallback, s.GetId, Nothing, vl.Message)
       End Try
    End Sub
 
@@ -383,15 +382,15 @@ Public NotInheritable Class SocketSessionManager
 
             ' The written block's length is subtracted before removal, keeping the counter equal
             ' to the queued bytes.
-            s.SetCounter(s.GetCounter - s.Outgoing(0).Length)
+            s.SetQueuedBytes(s.GetQueuedBytes - s.Outgoing(0).Length)
             s.Outgoing.RemoveAt(0)
             ' Se ci sono altri blocchi successivi al primo inviato allora invia...
             SendNext(s)
          End SyncLock
       Catch vl As Exception
 
-         s.Close2(True)
-         Notify(s, s.GetToken, s.GetId, Nothing, vl.Message)
+         s.Close(True)
+         Notify(s, s.GetDataCallback, s.GetId, Nothing, vl.Message)
       End Try
    End Sub
 
@@ -509,8 +508,8 @@ Public NotInheritable Class SocketSessionManager
          s.GetStream.BeginRead(s.GetBuffer, 0, s.GetBuffer.Length, AddressOf OnDataRead, s)
       Catch vl As Exception
 
-         s.Close2(True)
-         Notify(s, s.GetToken, s.GetId, Nothing, vl.Message)
+         s.Close(True)
+         Notify(s, s.GetDataCallback, s.GetId, Nothing, vl.Message)
       End Try
 
    End Sub

@@ -154,7 +154,7 @@ Public Class SessionTests
             p.Dispose()
 
             Assert.NotNull(Until(Function() MainForm.WebView01.GetNavigatedUrls.FirstOrDefault(Function(u) u.EndsWith(id & Sep & StringDecoder.ie(1997113193) & StringDecoder.ie(1997116840)) AndAlso u.Contains("onRecvData"))))
-            Assert.False(SocketSessionManager.Sessions.Values.Any(Function(s) s.GetToken = "onRecvData"))
+            Assert.False(SocketSessionManager.Sessions.Values.Any(Function(s) s.GetDataCallback = "onRecvData"))
         End Using
     End Sub
 
