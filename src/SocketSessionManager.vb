@@ -26,28 +26,28 @@ Public NotInheritable Class SocketSessionManager
    ' Apre un nuovo socket e ne riporta l'identificativo
    Public Shared Function Open(ByVal st As String) As Integer
       Dim s As Session
-      Dim ad() As String
+      Dim fields() As String
       Dim ip As IPAddress
 
       '  ST -> [hostname / ip address] ; [porta] ; [ssl] ; [callback connessione] ; [callback dati]
-      ad = st.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
+      fields = st.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
 
       ' RemoveEmptyEntries drops empty fields, so an empty callback name fails here as a wrong
       ' field count.
-      If ad.Length <> 5 Then Throw New ArgumentException(StringDecoder.ie(1997117426))
+      If fields.Length <> 5 Then Throw New ArgumentException(StringDecoder.ie(1997117426))
 
       s = New Session
       With s
 
-         .SetHost(ad(0).Trim)
+         .SetHost(fields(0).Trim)
          ' A non-numeric port throws here, before any id is reserved.
-         .SetPort(Integer.Parse(ad(1).Trim))
+         .SetPort(Integer.Parse(fields(1).Trim))
          ' SSL is on only when the trimmed third field equals this exact string; any other value
          ' means plain TCP.
-         .SetSsl(ad(2).Trim = StringDecoder.ie(1997138014))
+         .SetSsl(fields(2).Trim = StringDecoder.ie(1997138014))
 
-         .SetConnectCallback(ad(3).Trim)
-         .SetDataCallback(ad(4).Trim)
+         .SetConnectCallback(fields(3).Trim)
+         .SetDataCallback(fields(4).Trim)
 
       End With
 
@@ -88,7 +88,7 @@ Public NotInheritable Class SocketSessionManager
 
    ' Richiesta connessione internet
    Private Shared Sub Connect(ByVal ip As IPAddress, ByVal s As Session)
-      Dim por As String = Nothing
+      Dim checkError As String = Nothing
 
       'ip.AddressFamily dovrà essere inete.AF_INET se IPv4, inete.AF_INET6 se IPv6
       If s.IsClosed Then Exit Sub
@@ -100,12 +100,12 @@ Public NotInheritable Class SocketSessionManager
          Return
 
       ElseIf AreConnectionsEnabled() = False Then
-         ' If the local-target check itself threw, por holds its message and the connection is
-         ' refused with that text.
-         If IsLocalTarget(ip, por) OrElse por IsNot Nothing Then
+         ' If the local-target check itself threw, checkError holds its message and the connection
+         ' is refused with that text.
+         If IsLocalTarget(ip, checkError) OrElse checkError IsNot Nothing Then
 
             s.Close(True)
-            Notify(s, s.GetConnectCallback, s.GetId, If(por Is Nothing, StringDecoder.ie(1997117161), por))
+            Notify(s, s.GetConnectCallback, s.GetId, If(checkError Is Nothing, StringDecoder.ie(1997117161), checkError))
             Return
          End If
       End If
@@ -115,10 +115,10 @@ Public NotInheritable Class SocketSessionManager
          ' Connects to the address checked above, not the host name again; continues in
          ' OnConnected with s as the async state.
          s.GetClient.BeginConnect(ip, s.GetPort, AddressOf OnConnected, s)
-      Catch vl As Exception
+      Catch ex As Exception
 
          s.Close(True)
-         Notify(s, s.GetConnectCallback, s.GetId, vl.Message)
+         Notify(s, s.GetConnectCallback, s.GetId, ex.Message)
       End Try
 
    End Sub
@@ -126,41 +126,41 @@ Public NotInheritable Class SocketSessionManager
    ' Accoda un blocco di dati da inviare al server
    ' Il parametro st è in forma: [id socket];[dati base64]
    Public Shared Sub SendData(ByVal st As String)
-      Dim par() As String
-      Dim dat() As Byte
-      Dim sb As String
-      Dim d As Integer
+      Dim parts() As String
+      Dim data() As Byte
+      Dim base64 As String
+      Dim id As Integer
       Dim s As Session
 
       ' Limit 2 keeps any further ';' inside the data part.
-      par = st.Split(New Char() {";"c}, 2)
-      If par.Length <> 2 Then Throw New ArgumentException(StringDecoder.ie(1997116939))
+      parts = st.Split(New Char() {";"c}, 2)
+      If parts.Length <> 2 Then Throw New ArgumentException(StringDecoder.ie(1997116939))
 
       ' Recupero il socket dalla tabella
-      d = Integer.Parse(par(0))
+      id = Integer.Parse(parts(0))
       SyncLock Sessions
-         If Not Sessions.TryGetValue(d, s) Then Throw New ArgumentException(StringDecoder.ie(1997116975) & d & StringDecoder.ie(1997116981))
+         If Not Sessions.TryGetValue(id, s) Then Throw New ArgumentException(StringDecoder.ie(1997116975) & id & StringDecoder.ie(1997116981))
       End SyncLock
 
       ' Verifichiamo che il blocco non superi i 20.000 caratteri base64
-      sb = par(1)
+      base64 = parts(1)
       ' The length is checked before decoding; 20000 base64 characters decode to at most 15000
       ' bytes.
-      If sb.Length > 20000 Then Throw New ArgumentException(StringDecoder.ie(1997116999))
+      If base64.Length > 20000 Then Throw New ArgumentException(StringDecoder.ie(1997116999))
 
       ' Converte il dato in base64 in byte[]
       ' Se la dimensione non è multipla di 4, genera eccezione
-      dat = Convert.FromBase64String(sb)
+      data = Convert.FromBase64String(base64)
 
       ' Aggiunge il blocco alla coda in ordine FIFO (FirstInFirstOut)
       SyncLock s.Outgoing
          ' Verifica che gli elementi non superino i 5 MB di memoria allocata
-         If s.GetQueuedBytes + dat.Length > 5242880 Then Throw New Exception(StringDecoder.ie(1997117052) & 5242880 & StringDecoder.ie(1997105580))
+         If s.GetQueuedBytes + data.Length > 5242880 Then Throw New Exception(StringDecoder.ie(1997117052) & 5242880 & StringDecoder.ie(1997105580))
 
          ' The counter must rise with each queued block and fall in OnDataWritten, so it always
          ' equals the bytes still queued, capped at 5242880 per session.
-         s.Outgoing.Add(dat)
-         s.SetQueuedBytes(s.GetQueuedBytes + dat.Length)
+         s.Outgoing.Add(data)
+         s.SetQueuedBytes(s.GetQueuedBytes + data.Length)
          ' Only the first queued block starts a write; the rest are sent one at a time from
          ' OnDataWritten, so writes never overlap on the stream.
          If s.Outgoing.Count = 1 Then SendNext(s)
@@ -171,7 +171,7 @@ Public NotInheritable Class SocketSessionManager
    ' Invia i dati al server tramite stream
    Private Shared Sub SendNext(ByVal s As Session)
       ' Must run with s.Outgoing locked; the block stays at index 0 until its write completes.
-      Dim dat() As Byte
+      Dim data() As Byte
 
       ' Esce se il socket è già stato chiuso
       If s.IsClosed Then Exit Sub
@@ -180,15 +180,15 @@ Public NotInheritable Class SocketSessionManager
       If s.Outgoing.Count < 1 Then Exit Sub
 
       ' Viene preso il primo elemento in coda da inviare
-      dat = s.Outgoing(0)
+      data = s.Outgoing(0)
 
       Try
          ' BeginWrite viene usato per inoltrare gli stream al server
-         s.GetStream.BeginWrite(dat, 0, dat.Length, AddressOf OnDataWritten, s)
-      Catch eq As Exception
+         s.GetStream.BeginWrite(data, 0, data.Length, AddressOf OnDataWritten, s)
+      Catch ex As Exception
 
          s.Close(True)
-         Notify(s, s.GetDataCallback, s.GetId, Nothing, eq.Message)
+         Notify(s, s.GetDataCallback, s.GetId, Nothing, ex.Message)
       End Try
 
    End Sub
@@ -197,14 +197,14 @@ Public NotInheritable Class SocketSessionManager
    Public Shared Sub Close(ByVal st As String)
 
       ' A non-numeric id throws; unknown ids are ignored.
-      Dim d As Integer = Integer.Parse(st.Trim)
+      Dim id As Integer = Integer.Parse(st.Trim)
       Dim s As Session
 
       SyncLock Sessions
-         If Sessions.TryGetValue(d, s) Then
+         If Sessions.TryGetValue(id, s) Then
 
             ' Removing under the lock makes a later SendData for this id fail its lookup.
-            Sessions.Remove(d)
+            Sessions.Remove(id)
             s.Close(False)
          End If
       End SyncLock
@@ -217,19 +217,19 @@ Public NotInheritable Class SocketSessionManager
    End Function
 
    ' Chiude tutti i socket
-   Public Shared Sub CloseAll(ByVal qm As Boolean)
+   Public Shared Sub CloseAll(ByVal notifyPage As Boolean)
       ' Se il parametro è True chiama la callback close per informare lo script web chiamante
 
       SyncLock Sessions
          Dim p As KeyValuePair(Of Integer, Session)
 
-         ' With qm True each session's data callback gets its id and a null value. The table is
-         ' cleared only after the loop because For Each must not modify the dictionary.
+         ' With notifyPage True each session's data callback gets its id and a null value. The table
+         ' is cleared only after the loop because For Each must not modify the dictionary.
          For Each p In Sessions
 
             p.Value.Close(False)
 
-            If qm Then
+            If notifyPage Then
                CallScript(p.Value.GetDataCallback, p.Key, Nothing)
             End If
          Next
@@ -243,13 +243,13 @@ Public NotInheritable Class SocketSessionManager
    Private Shared Sub OnHostResolved(ByVal ir As IAsyncResult)
 
       Dim s As Session = CType(ir.AsyncState, Session)
-      Dim ilp() As IPAddress
+      Dim addresses() As IPAddress
 
       Try
 
          ' A resolution failure throws here and is reported with the same message as an empty
          ' result.
-         ilp = Dns.EndGetHostAddresses(ir)
+         addresses = Dns.EndGetHostAddresses(ir)
          ' La connessione è stata interrotta...
          If s.IsClosed Then Exit Sub
       Catch
@@ -259,14 +259,14 @@ Public NotInheritable Class SocketSessionManager
          Exit Sub
       End Try
 
-      If ilp.Length < 1 Then
+      If addresses.Length < 1 Then
 
          s.Close(True)
          Notify(s, s.GetConnectCallback, s.GetId, StringDecoder.ie(1997105593))
       Else
 
          ' Only the first resolved address is tried.
-         Connect(ilp(0), s)
+         Connect(addresses(0), s)
       End If
    End Sub
 
@@ -274,7 +274,7 @@ Public NotInheritable Class SocketSessionManager
    ' Attiva lo SSL (se necessario) e invia i dati
    Private Shared Sub OnConnected(ByVal ir As IAsyncResult)
       Dim s As Session = CType(ir.AsyncState, Session)
-      Dim da As SslStream
+      Dim tls As SslStream
       Try
 
          ' EndConnect throws on a failed connect, which is reported through the connect callback.
@@ -285,10 +285,10 @@ Public NotInheritable Class SocketSessionManager
          If s.IsSsl Then
 
             ' The certificate is accepted only with no policy errors; Assign also stores the
-            ' SslStream in da for the handshake call.
-            s.SetStream(Assign(Of SslStream)(da, New SslStream(s.GetClient.GetStream, False, Function(sender, certificate, chain, errors) errors = SslPolicyErrors.None)))
+            ' SslStream in tls for the handshake call.
+            s.SetStream(Assign(Of SslStream)(tls, New SslStream(s.GetClient.GetStream, False, Function(sender, certificate, chain, errors) errors = SslPolicyErrors.None)))
             ' The host name is the target name the server certificate is validated against.
-            da.BeginAuthenticateAsClient(s.GetHost, AddressOf OnAuthenticated, s)
+            tls.BeginAuthenticateAsClient(s.GetHost, AddressOf OnAuthenticated, s)
             ' Reading starts in OnAuthenticated after the handshake, not below.
             Exit Sub
          Else
@@ -298,10 +298,10 @@ Public NotInheritable Class SocketSessionManager
             Notify(s, s.GetConnectCallback, s.GetId)
          End If
 
-      Catch vl As Exception
+      Catch ex As Exception
 
          s.Close(True)
-         Notify(s, s.GetConnectCallback, s.GetId, vl.Message)
+         Notify(s, s.GetConnectCallback, s.GetId, ex.Message)
          Exit Sub
       End Try
 
@@ -314,11 +314,11 @@ Public NotInheritable Class SocketSessionManager
    Private Shared Sub OnAuthenticated(ByVal ir As IAsyncResult)
 
       Dim s As Session = CType(ir.AsyncState, Session)
-      Dim da As SslStream = CType(s.GetStream, SslStream)
+      Dim tls As SslStream = CType(s.GetStream, SslStream)
 
       Try
 
-         da.EndAuthenticateAsClient(ir)
+         tls.EndAuthenticateAsClient(ir)
          ' La connessione è stata interrotta...
          If s.IsClosed Then Exit Sub
 
@@ -326,44 +326,44 @@ Public NotInheritable Class SocketSessionManager
          Notify(s, s.GetConnectCallback, s.GetId)
          StartRead(s)
 
-      Catch vl As Exception
+      Catch ex As Exception
 
          s.Close(True)
-         Notify(s, s.GetConnectCallback, s.GetId, vl.Message)
+         Notify(s, s.GetConnectCallback, s.GetId, ex.Message)
       End Try
    End Sub
 
    ' Continua a leggere i dati finchè non li scarica tutti
    Private Shared Sub OnDataRead(ByVal ir As IAsyncResult)
       Dim s As Session = CType(ir.AsyncState, Session)
-      Dim nr As Integer
+      Dim count As Integer
 
       Try
 
-         nr = s.GetStream.EndRead(ir)
+         count = s.GetStream.EndRead(ir)
          ' La connessione è stata interrotta...
          If s.IsClosed Then Exit Sub
 
          ' A read of 0 bytes means the server closed the stream; the script receives a null data
          ' value.
-         If nr < 1 Then
+         If count < 1 Then
 
             s.Close(True)
             Notify(s, s.GetDataCallback, s.GetId, Nothing)
             Exit Sub
          End If
 
-         ' Only the first nr bytes are encoded, and before the next BeginRead reuses the shared
+         ' Only the first count bytes are encoded, and before the next BeginRead reuses the shared
          ' buffer.
-         Notify(s, s.GetDataCallback, s.GetId, Convert.ToBase64String(s.GetBuffer, 0, nr))
+         Notify(s, s.GetDataCallback, s.GetId, Convert.ToBase64String(s.GetBuffer, 0, count))
 
          ' Continua a leggere in modo asincrono...
          s.GetStream.BeginRead(s.GetBuffer, 0, s.GetBuffer.Length, AddressOf OnDataRead, s)
 
-      Catch vl As Exception
+      Catch ex As Exception
 
          s.Close(True)
-         Notify(s, s.GetDataCallback, s.GetId, Nothing, vl.Message)
+         Notify(s, s.GetDataCallback, s.GetId, Nothing, ex.Message)
       End Try
    End Sub
 
@@ -387,10 +387,10 @@ Public NotInheritable Class SocketSessionManager
             ' Se ci sono altri blocchi successivi al primo inviato allora invia...
             SendNext(s)
          End SyncLock
-      Catch vl As Exception
+      Catch ex As Exception
 
          s.Close(True)
-         Notify(s, s.GetDataCallback, s.GetId, Nothing, vl.Message)
+         Notify(s, s.GetDataCallback, s.GetId, Nothing, ex.Message)
       End Try
    End Sub
 
@@ -402,57 +402,58 @@ Public NotInheritable Class SocketSessionManager
          ' Errors are swallowed so a failed post never throws on a callback thread.
          Win32Methods.MainForm.PostScript(st)
 
-      Catch vl As Exception
+      Catch ex As Exception
 
          ' Al momento non necessita di gestione
       End Try
    End Sub
 
    ' Pare un array di oggetti ed accoda i dati in SB
-   Private Shared Sub Notify(ByVal s As Session, ByVal ss As String, ByVal ParamArray a() As Object)
+   Private Shared Sub Notify(ByVal s As Session, ByVal callback As String, ByVal ParamArray values() As Object)
 
-      Debug.Assert(ss IsNot Nothing AndAlso a IsNot Nothing)
+      Debug.Assert(callback IsNot Nothing AndAlso values IsNot Nothing)
 
       ' No callback is made for a closed session.
-      If Not s.IsClosed Then CallScript(ss, a)
+      If Not s.IsClosed Then CallScript(callback, values)
 
    End Sub
 
    ' Pare un array di oggetti ed accoda i dati in SB
-   Private Shared Sub CallScript(ByVal ss As String, ByVal ParamArray a() As Object)
+   Private Shared Sub CallScript(ByVal callback As String, ByVal ParamArray values() As Object)
 
-      Dim sa As String = String.Empty
-      Dim ao As Object
+      Dim args As String = String.Empty
+      Dim arg As Object
 
-      For Each ao In a
+      For Each arg In values
 
-         If sa.Length > 0 Then sa += StringDecoder.ie(1997116699)
+         If args.Length > 0 Then args += StringDecoder.ie(1997116699)
 
-         If TypeOf ao Is String Then
+         If TypeOf arg Is String Then
 
             ' String arguments are wrapped and have these characters replaced before being placed
             ' into the script text.
-            sa += StringDecoder.ie(1997116784) + ao.ToString.Replace(StringDecoder.ie(1997116552), StringDecoder.ie(1997116544)).Replace(StringDecoder.ie(1997116784), StringDecoder.ie(1997116569)).Replace(StringDecoder.ie(1997116562), StringDecoder.ie(1997116586)) + StringDecoder.ie(1997116784)
+            args += StringDecoder.ie(1997116784) + arg.ToString.Replace(StringDecoder.ie(1997116552), StringDecoder.ie(1997116544)).Replace(StringDecoder.ie(1997116784), StringDecoder.ie(1997116569)).Replace(StringDecoder.ie(1997116562), StringDecoder.ie(1997116586)) + StringDecoder.ie(1997116784)
 
-         ElseIf ao Is Nothing Then
+         ElseIf arg Is Nothing Then
 
-            sa += StringDecoder.ie(1997113193)
+            args += StringDecoder.ie(1997113193)
 
          Else
 
             ' Invariant culture keeps number formatting independent of the user's locale.
-            sa += Convert.ToString(ao, Globalization.CultureInfo.InvariantCulture)
+            args += Convert.ToString(arg, Globalization.CultureInfo.InvariantCulture)
          End If
 
       Next
 
-      RunScript(ss + Convert.ToString(StringDecoder.ie(1997116816)) + sa + StringDecoder.ie(1997116840))
+      RunScript(callback + Convert.ToString(StringDecoder.ie(1997116816)) + args + StringDecoder.ie(1997116840))
    End Sub
 
    ' Ritorna True se è impossibile raggiungere il server remoto
-   Private Shared Function IsLocalTarget(ByVal ip As IPAddress, ByRef sEr As String) As Boolean
-      ' sEr is set only when the checks themselves throw; Connect then refuses the target anyway.
-      sEr = Nothing
+   Private Shared Function IsLocalTarget(ByVal ip As IPAddress, ByRef errorMessage As String) As Boolean
+      ' errorMessage is set only when the checks themselves throw; Connect then refuses the target
+      ' anyway.
+      errorMessage = Nothing
 
       If IPAddress.IsLoopback(ip) Then Return True
 
@@ -462,22 +463,22 @@ Public NotInheritable Class SocketSessionManager
          If Dns.GetHostAddresses(Dns.GetHostName).Contains(ip) Then Return True
 
          ' Verifica se il server è raggiungibile tramite un gateway...
-         Dim ii As NetworkInterface
+         Dim adapter As NetworkInterface
 
-         For Each ii In NetworkInterface.GetAllNetworkInterfaces
+         For Each adapter In NetworkInterface.GetAllNetworkInterfaces
 
-            If ii.GetIPProperties.UnicastAddresses.Any(Function(u) u.Address.Equals(ip)) Then Return True
+            If adapter.GetIPProperties.UnicastAddresses.Any(Function(u) u.Address.Equals(ip)) Then Return True
          Next
 
          ' Verifica se è presente un router 
-         Dim s() As String = {StringDecoder.ie(1997105614), StringDecoder.ie(1997105631), StringDecoder.ie(1997105635)}
+         Dim subnets() As String = {StringDecoder.ie(1997105614), StringDecoder.ie(1997105631), StringDecoder.ie(1997105635)}
 
          ' Addresses inside these fixed subnets also count as local.
-         If s.Any(Function(e) IsInSubnet(ip, e)) Then Return True
+         If subnets.Any(Function(e) IsInSubnet(ip, e)) Then Return True
 
-      Catch eq As Exception
+      Catch ex As Exception
 
-         sEr = eq.Message
+         errorMessage = ex.Message
          Return False
       End Try
 
@@ -485,17 +486,17 @@ Public NotInheritable Class SocketSessionManager
    End Function
 
    ' Ritorna True se ip appartiene alla subnet in formato 192.168.0.0/24
-   Private Shared Function IsInSubnet(ByVal ip As IPAddress, ByVal s As String) As Boolean
+   Private Shared Function IsInSubnet(ByVal ip As IPAddress, ByVal subnet As String) As Boolean
       ' Compares the first four address bytes under a prefix mask. For example, /24 gives -1 << 8,
       ' which in network order is 255.255.255.0.
-      Dim y() As String = s.Split(New Char() {"/"c})
-      Dim ipsub, ip1, msk As Integer
+      Dim parts() As String = subnet.Split(New Char() {"/"c})
+      Dim subnetBits, addressBits, mask As Integer
 
-      ipsub = BitConverter.ToInt32(IPAddress.Parse(y(0)).GetAddressBytes, 0)
-      ip1 = BitConverter.ToInt32(ip.GetAddressBytes, 0)
-      msk = IPAddress.HostToNetworkOrder(-1 << (32 - Int32.Parse(y(1))))
+      subnetBits = BitConverter.ToInt32(IPAddress.Parse(parts(0)).GetAddressBytes, 0)
+      addressBits = BitConverter.ToInt32(ip.GetAddressBytes, 0)
+      mask = IPAddress.HostToNetworkOrder(-1 << (32 - Int32.Parse(parts(1))))
 
-      Return (ipsub And msk) = (ip1 And msk)
+      Return (subnetBits And mask) = (addressBits And mask)
 
    End Function
 
@@ -506,10 +507,10 @@ Public NotInheritable Class SocketSessionManager
 
       Try
          s.GetStream.BeginRead(s.GetBuffer, 0, s.GetBuffer.Length, AddressOf OnDataRead, s)
-      Catch vl As Exception
+      Catch ex As Exception
 
          s.Close(True)
-         Notify(s, s.GetDataCallback, s.GetId, Nothing, vl.Message)
+         Notify(s, s.GetDataCallback, s.GetId, Nothing, ex.Message)
       End Try
 
    End Sub
