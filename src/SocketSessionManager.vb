@@ -52,7 +52,7 @@ Public NotInheritable Class SocketSessionManager
       End With
 
       If String.IsNullOrEmpty(s.GetHost) Then Throw New ArgumentException(StringDecoder.ie(1997117214))
-      If s.GetPort < 1 OrElse s.GetPort > 65535 Then Throw New ArgumentException(StringDecoder.ie(1997117217))
+      If s.GetPort < 1 OrElse s.GetPort > IPEndPoint.MaxPort Then Throw New ArgumentException(StringDecoder.ie(1997117217))
       If String.IsNullOrEmpty(s.GetConnectCallback) Then Throw New ArgumentException(StringDecoder.ie(1997117236))
       If String.IsNullOrEmpty(s.GetDataCallback) Then Throw New ArgumentException(StringDecoder.ie(1997117282))
 
@@ -284,9 +284,9 @@ Public NotInheritable Class SocketSessionManager
 
          If s.IsSsl Then
 
-            ' The certificate is accepted only with no policy errors; Assign also stores the
-            ' SslStream in tls for the handshake call.
-            s.SetStream(Assign(Of SslStream)(tls, New SslStream(s.GetClient.GetStream, False, Function(sender, certificate, chain, errors) errors = SslPolicyErrors.None)))
+            ' The certificate is accepted only with no policy errors.
+            tls = New SslStream(s.GetClient.GetStream, False, Function(sender, certificate, chain, errors) errors = SslPolicyErrors.None)
+            s.SetStream(tls)
             ' The host name is the target name the server certificate is validated against.
             tls.BeginAuthenticateAsClient(s.GetHost, AddressOf OnAuthenticated, s)
             ' Reading starts in OnAuthenticated after the handshake, not below.
@@ -446,7 +446,7 @@ Public NotInheritable Class SocketSessionManager
 
       Next
 
-      RunScript(callback + Convert.ToString(StringDecoder.ie(1997116816)) + args + StringDecoder.ie(1997116840))
+      RunScript(callback + StringDecoder.ie(1997116816) + args + StringDecoder.ie(1997116840))
    End Sub
 
    ' Ritorna True se è impossibile raggiungere il server remoto
@@ -514,13 +514,5 @@ Public NotInheritable Class SocketSessionManager
       End Try
 
    End Sub
-
-   ' Attribuisce il valore di ritorno alla variabile e ritorna il valore
-   Private Shared Function Assign(Of T)(ByRef a As T, ByVal b As T) As T
-      ' Stores b into a ByRef variable and returns it, so one expression can both assign and pass
-      ' the value.
-      a = b
-      Return b
-   End Function
 
 End Class
