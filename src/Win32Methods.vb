@@ -7,12 +7,12 @@ Imports System.Text
 ''' </summary>
 Friend Module Win32Methods
 
-   Public Declare Function GetWindowTextA Lib "user32" (ByVal p0 As IntPtr, ByVal p1 As StringBuilder, ByVal p2 As Integer) As Integer
-   Public Declare Function PostMessageA Lib "user32" (ByVal p0 As Integer, ByVal p1 As Integer, ByVal p2 As Integer, ByVal p3 As Integer) As Integer
-   Public Declare Auto Function FindWindow Lib "user32.dll" (ByVal p0 As String, ByVal p1 As String) As Integer
-   Public Declare Auto Function SendMessage Lib "user32" (ByVal p0 As IntPtr, ByVal p1 As UInteger, ByVal p2 As IntPtr, ByVal p3 As IntPtr) As IntPtr
-   Public Declare Auto Function FindWindowEx Lib "user32.dll" (ByVal p0 As IntPtr, ByVal p1 As IntPtr, ByVal p2 As String, ByVal p3 As String) As IntPtr
-   Public Declare Function mouse_event Lib "user32.dll" (ByVal p0 As Integer, ByVal p1 As Integer, ByVal p2 As Integer, ByVal p3 As Integer, ByVal p4 As Integer) As Boolean
+   Public Declare Function GetWindowTextA Lib "user32" (ByVal hWnd As IntPtr, ByVal lpString As StringBuilder, ByVal nMaxCount As Integer) As Integer
+   Public Declare Function PostMessageA Lib "user32" (ByVal hWnd As Integer, ByVal Msg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
+   Public Declare Auto Function FindWindow Lib "user32.dll" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
+   Public Declare Auto Function SendMessage Lib "user32" (ByVal hWnd As IntPtr, ByVal Msg As UInteger, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
+   Public Declare Auto Function FindWindowEx Lib "user32.dll" (ByVal hwndParent As IntPtr, ByVal hwndChildAfter As IntPtr, ByVal lpszClass As String, ByVal lpszWindow As String) As IntPtr
+   Public Declare Function mouse_event Lib "user32.dll" (ByVal dwFlags As Integer, ByVal dx As Integer, ByVal dy As Integer, ByVal dwData As Integer, ByVal dwExtraInfo As Integer) As Boolean
 
    Public LabelOne As String
    Public LabelTwo As String
