@@ -22,7 +22,11 @@ Friend Module App
                 Started = True
             End If
         End SyncLock
-        Return Until(Function() If(PrTest.Win32Methods.MainForm IsNot Nothing AndAlso PrTest.Win32Methods.MainForm.IsHandleCreated, PrTest.Win32Methods.MainForm, Nothing))
+        ' Form1_Load sets MainForm first and runs inside the handle's creation; until that ends, Mono
+        ' runs Invoke on the calling thread, before Load has added the listeners and the printing
+        ' service. So the form counts as started once InvokeRequired, and this is called from the
+        ' tests' thread only
+        Return Until(Function() If(PrTest.Win32Methods.MainForm IsNot Nothing AndAlso PrTest.Win32Methods.MainForm.IsHandleCreated AndAlso PrTest.Win32Methods.MainForm.InvokeRequired, PrTest.Win32Methods.MainForm, Nothing))
     End Function
 
     ' Runs f on the window's thread
@@ -32,8 +36,10 @@ Friend Module App
 
     ' La pagina chiama una funzione registrata dal programma
     Friend Sub Page(ByVal name As String, ByVal data As String)
+        Dim f As PrTest.Form1 = MainForm()
+
         Ui(Function()
-               MainForm.WebView01.DispatchPageMessage(name, data)
+               f.WebView01.DispatchPageMessage(name, data)
                Return True
            End Function)
     End Sub
